@@ -67,7 +67,9 @@ Public Class RalvaNor
     Public Shared Function SendARP(ByVal DestIP As Integer, ByVal SrcIP As Integer, _
                     ByVal pMacAddr As Byte(), ByRef PhyAddrLen As Integer) As Integer
     End Function
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
+    Private Shared Sub Sleep(ByVal dwMilliseconds As Integer)
+        Threading.Thread.Sleep(dwMilliseconds)
+    End Sub
 
 #End Region
 
