@@ -109,7 +109,7 @@ Public Class RalvaNor
         ' Three rounds are sent because a single UDP datagram may be lost.
         For iloop = 0 To 2
             If SNMP_POLL.SupportIPv4 And BUTTON_IPV4.Checked Then
-                SNMP_POLL.PingV4("255.255.255.255")
+                SNMP_POLL.PingV4(My.Settings.PollBroadcastAddress)
                 For Each e2 In ScanTable
                     SNMP_POLL.PingV4(e2.Key)
                 Next
@@ -268,7 +268,7 @@ Public Class RalvaNor
         clickRefresh = True
         If BUTTON_POLL.Checked Then
             If SNMP_POLL.SupportIPv4 And BUTTON_IPV4.Checked Then
-                SNMP_POLL.PingV4("255.255.255.255")
+                SNMP_POLL.PingV4(My.Settings.PollBroadcastAddress)
                 Dim e2 As DictionaryEntry
                 For Each e2 In ScanTable
                     ' Each 250 ms pause blocks the UI thread; with 8 ScanTable entries it is held
@@ -522,7 +522,7 @@ Public Class RalvaNor
                 ' A successful exchange also stores the reply in DeviceTable, which the lookup
                 ' below reads, so the query must run first. The multicast group is asked first,
                 ' then the device's own address; ARP is the last fallback for the MAC text.
-                If SendRecvUpdPackets(mcaddr, "224.0.5.128") = False Then
+                If SendRecvUpdPackets(mcaddr, My.Settings.DeviceQueryGroup) = False Then
                     If SendRecvUpdPackets(mcaddr, orgIP) = False Then
                         macStr = " (" & GetMACAddress(orgIP) & ")"
                     End If
@@ -715,7 +715,7 @@ Public Class RalvaNor
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         If BUTTON_POLL.Checked Then
             If SNMP_POLL.SupportIPv4 And BUTTON_IPV4.Checked Then
-                SNMP_POLL.PingV4("255.255.255.255")
+                SNMP_POLL.PingV4(My.Settings.PollBroadcastAddress)
                 Dim e2 As DictionaryEntry
                 For Each e2 In ScanTable
                     SNMP_POLL.PingV4(e2.Key)
@@ -1044,7 +1044,7 @@ Public Class RalvaNor
 
             If (reval = 0) Then
                 t = System.BitConverter.ToString(pMacAddr, 0, pMacAddr.Length)
-                If SendRecvUpdPackets(pMacAddr, "224.0.5.128") = False Then
+                If SendRecvUpdPackets(pMacAddr, My.Settings.DeviceQueryGroup) = False Then
                     SendRecvUpdPackets(pMacAddr, ipAddr)
                 End If
 
@@ -1058,7 +1058,7 @@ Public Class RalvaNor
                 pMacAddr(4) = 255
                 pMacAddr(5) = 255
                 If SendRecvUpdPackets(pMacAddr, ipAddr) = False Then
-                    SendRecvUpdPackets(pMacAddr, "224.0.5.128")
+                    SendRecvUpdPackets(pMacAddr, My.Settings.DeviceQueryGroup)
                 End If
             End If
         Catch ex As Exception
@@ -1444,7 +1444,7 @@ Public Class RalvaNor
                     Return False
                 End If
 
-                If SendConfUpdPackets("224.0.5.128", currDevice) = False Then
+                If SendConfUpdPackets(My.Settings.DeviceQueryGroup, currDevice) = False Then
                     SendConfUpdPackets(ipAddr, currDevice)
                 End If
                 ' This message and the reset below run whether or not either send got a reply.
@@ -1460,7 +1460,7 @@ Public Class RalvaNor
                 AKNIC.Init()
 
                 If SNMP_POLL.SupportIPv4 And BUTTON_IPV4.Checked Then
-                    SNMP_POLL.PingV4("255.255.255.255")
+                    SNMP_POLL.PingV4(My.Settings.PollBroadcastAddress)
                     Dim e2 As DictionaryEntry
                     For Each e2 In ScanTable
                         SNMP_POLL.PingV4(e2.Key)

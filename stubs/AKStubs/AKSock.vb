@@ -24,10 +24,10 @@ Namespace AKSock
 
         Public Event onDataArrival(ByVal m As sModel, ByVal IP As String)
 
-        Private Const SYS_DESCR As String = "1.3.6.1.2.1.1.1.0"
-        Private Const SYS_NAME As String = "1.3.6.1.2.1.1.5.0"
-        Private Const SOFTWARE_REV As String = "1.3.6.1.2.1.47.1.1.1.1.10.1"
-        Private Const IF_PHYS_ADDRESS As String = "1.3.6.1.2.1.2.2.1.6.1"
+        Public Const SYS_DESCR As String = "1.3.6.1.2.1.1.1.0"
+        Public Const SYS_NAME As String = "1.3.6.1.2.1.1.5.0"
+        Public Const SOFTWARE_REV As String = "1.3.6.1.2.1.47.1.1.1.1.10.1"
+        Public Const IF_PHYS_ADDRESS As String = "1.3.6.1.2.1.2.2.1.6.1"
         Private Shared ReadOnly Oids() As String = {SYS_DESCR, SYS_NAME, SOFTWARE_REV, IF_PHYS_ADDRESS}
 
         Private socketV4 As Socket
@@ -84,7 +84,7 @@ Namespace AKSock
                 Catch ex As ObjectDisposedException
                     Return
                 End Try
-                Dim values As Dictionary(Of String, Byte()) = DecodeGetResponse(buffer, n)
+                Dim values As Dictionary(Of String, Byte()) = DecodeMessage(buffer, n)
                 If values Is Nothing Then Continue Do
                 Dim ip As String = CType(remote, IPEndPoint).Address.ToString()
                 Dim m As New sModel
@@ -110,19 +110,29 @@ Namespace AKSock
 #Region "BER"
         ''' <summary>SEQUENCE { version 0, community "public", GetRequest { id, 0, 0, varbinds } }</summary>
         Public Shared Function EncodeGetRequest(ByVal id As Integer, ByVal oids() As String) As Byte()
-            Dim binds As New List(Of Byte)
+            Dim binds As New List(Of KeyValuePair(Of String, Byte()))
             For Each oid As String In oids
-                binds.AddRange(Tlv(&H30, Concat(Tlv(&H6, EncodeOid(oid)), Tlv(&H5, New Byte() {}))))
+                binds.Add(New KeyValuePair(Of String, Byte())(oid, Nothing))
             Next
-            Dim pdu As Byte() = Tlv(&HA0, Concat(EncodeInteger(id), EncodeInteger(0), EncodeInteger(0), Tlv(&H30, binds.ToArray())))
+            Return EncodeMessage(&HA0, id, binds)
+        End Function
+
+        ''' <summary>An SNMP v1 message; a value Nothing is sent as NULL, any other as OCTET STRING.</summary>
+        Public Shared Function EncodeMessage(ByVal pduTag As Byte, ByVal id As Integer, ByVal binds As IEnumerable(Of KeyValuePair(Of String, Byte()))) As Byte()
+            Dim list As New List(Of Byte)
+            For Each bind In binds
+                Dim value As Byte() = If(bind.Value Is Nothing, Tlv(&H5, New Byte() {}), Tlv(&H4, bind.Value))
+                list.AddRange(Tlv(&H30, Concat(Tlv(&H6, EncodeOid(bind.Key)), value)))
+            Next
+            Dim pdu As Byte() = Tlv(pduTag, Concat(EncodeInteger(id), EncodeInteger(0), EncodeInteger(0), Tlv(&H30, list.ToArray())))
             Return Tlv(&H30, Concat(EncodeInteger(0), Tlv(&H4, Encoding.ASCII.GetBytes("public")), pdu))
         End Function
 
         ''' <summary>
-        ''' Reads a GetResponse (or any PDU when anyPdu is set) into OID text and value bytes;
-        ''' Nothing when the message is not one.
+        ''' Reads a message whose PDU has the tag pduTag (a GetResponse unless told) into OID text and
+        ''' value bytes, in their order, and its request id; Nothing when the message is not one.
         ''' </summary>
-        Public Shared Function DecodeGetResponse(ByVal data() As Byte, ByVal length As Integer, Optional ByVal pduTag As Byte = &HA2) As Dictionary(Of String, Byte())
+        Public Shared Function DecodeMessage(ByVal data() As Byte, ByVal length As Integer, Optional ByVal pduTag As Byte = &HA2, Optional ByRef id As Integer = 0) As Dictionary(Of String, Byte())
             Try
                 Dim pos As Integer = 0
                 Dim message As Byte() = ReadTlv(data, pos, length, &H30)
@@ -131,7 +141,10 @@ Namespace AKSock
                 ReadTlv(message, pos, message.Length, &H4)
                 Dim pdu As Byte() = ReadTlv(message, pos, message.Length, pduTag)
                 pos = 0
-                ReadTlv(pdu, pos, pdu.Length, &H2)
+                id = 0
+                For Each b As Byte In ReadTlv(pdu, pos, pdu.Length, &H2)
+                    id = (id << 8) Or b
+                Next
                 ReadTlv(pdu, pos, pdu.Length, &H2)
                 ReadTlv(pdu, pos, pdu.Length, &H2)
                 Dim binds As Byte() = ReadTlv(pdu, pos, pdu.Length, &H30)
@@ -170,7 +183,7 @@ Namespace AKSock
             Return content
         End Function
 
-        Public Shared Function Tlv(ByVal tag As Byte, ByVal content() As Byte) As Byte()
+        Private Shared Function Tlv(ByVal tag As Byte, ByVal content() As Byte) As Byte()
             Dim head As New List(Of Byte) From {tag}
             If content.Length < &H80 Then
                 head.Add(CByte(content.Length))
@@ -182,7 +195,7 @@ Namespace AKSock
             Return Concat(head.ToArray(), content)
         End Function
 
-        Public Shared Function EncodeInteger(ByVal value As Integer) As Byte()
+        Private Shared Function EncodeInteger(ByVal value As Integer) As Byte()
             Dim bytes As New List(Of Byte)(BitConverter.GetBytes(value))
             bytes.Reverse()
             Do While bytes.Count > 1 AndAlso ((bytes(0) = 0 AndAlso bytes(1) < &H80) OrElse (bytes(0) = &HFF AndAlso bytes(1) >= &H80))
