@@ -59,6 +59,10 @@ Public Class RalvaNor
     ''' </summary>
     Public ThreadIsFinished As New Threading.ManualResetEvent(False)
     Public receivingUdpClient As UdpClient
+    ''' <summary>
+    ''' The address boxes' mask "999.999.999.999" shows its "." as the culture's decimal separator.
+    ''' </summary>
+    Private ReadOnly AddressSeparator As Char = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator(0)
 #End Region
 
 #Region "Functions"
@@ -1239,13 +1243,13 @@ Public Class RalvaNor
             sendupdPackets(5) = 3
             sendupdPackets(6) = 0
             sendupdPackets(7) = 23
-            ' The dialog fields hold comma-separated octets. Leading zeros are stripped, so "010"
-            ' becomes "10" and "000" becomes "0". Address, mask and gateway go to bytes 8-11,
-            ' 12-15 and 16-19; a field without a comma leaves its four bytes at 0. This parsing
+            ' The dialog fields hold octets separated by AddressSeparator. Leading zeros are
+            ' stripped, so "010" becomes "10" and "000" becomes "0". Address, mask and gateway go to
+            ' bytes 8-11, 12-15 and 16-19; a field without a separator leaves its four bytes at 0. This parsing
             ' runs outside the Try, so fewer than four parts or a non-numeric part throws to the
             ' caller before anything is sent.
-            If NetworkConf.IPAddress.Text.Contains(",") Then
-                Dim ipArray() As String = NetworkConf.IPAddress.Text.Split(New Char() {","c})
+            If NetworkConf.IPAddress.Text.Contains(AddressSeparator) Then
+                Dim ipArray() As String = NetworkConf.IPAddress.Text.Split(AddressSeparator)
                 Dim k As Integer = 0
                 For k = 0 To 3
                     ipArray(k) = Trim(ipArray(k))
@@ -1259,8 +1263,8 @@ Public Class RalvaNor
                     sendupdPackets(8 + k) = Convert.ToInt32(ipArray(k))
                 Next
             End If
-            If NetworkConf.SubNetMask.Text.Contains(",") Then
-                Dim ipArray() As String = NetworkConf.SubNetMask.Text.Split(New Char() {","c})
+            If NetworkConf.SubNetMask.Text.Contains(AddressSeparator) Then
+                Dim ipArray() As String = NetworkConf.SubNetMask.Text.Split(AddressSeparator)
                 Dim k As Integer = 0
                 For k = 0 To 3
                     ipArray(k) = Trim(ipArray(k))
@@ -1274,8 +1278,8 @@ Public Class RalvaNor
                     sendupdPackets(12 + k) = Convert.ToInt32(ipArray(k))
                 Next
             End If
-            If NetworkConf.GatewayAddress.Text.Contains(",") Then
-                Dim ipArray() As String = NetworkConf.GatewayAddress.Text.Split(New Char() {","c})
+            If NetworkConf.GatewayAddress.Text.Contains(AddressSeparator) Then
+                Dim ipArray() As String = NetworkConf.GatewayAddress.Text.Split(AddressSeparator)
                 Dim k As Integer = 0
                 For k = 0 To 3
                     ipArray(k) = Trim(ipArray(k))
@@ -1393,7 +1397,7 @@ Public Class RalvaNor
                         End If
 
                     Next
-                    NetworkConf.IPAddress.Text = ipArray(0) & "," & ipArray(1) & "," & ipArray(2) & "," & ipArray(3)
+                    NetworkConf.IPAddress.Text = ipArray(0) & AddressSeparator & ipArray(1) & AddressSeparator & ipArray(2) & AddressSeparator & ipArray(3)
                 Else
                     NetworkConf.IPAddress.Text = ipAddr
                 End If
@@ -1413,7 +1417,7 @@ Public Class RalvaNor
                         End If
 
                     Next
-                    NetworkConf.SubNetMask.Text = ipMaskArray(0) & "," & ipMaskArray(1) & "," & ipMaskArray(2) & "," & ipMaskArray(3)
+                    NetworkConf.SubNetMask.Text = ipMaskArray(0) & AddressSeparator & ipMaskArray(1) & AddressSeparator & ipMaskArray(2) & AddressSeparator & ipMaskArray(3)
                 Else
                     NetworkConf.SubNetMask.Text = currDevice.maskStr
                 End If
@@ -1432,7 +1436,7 @@ Public Class RalvaNor
                         End If
 
                     Next
-                    NetworkConf.GatewayAddress.Text = ipGatewayArray(0) & "," & ipGatewayArray(1) & "," & ipGatewayArray(2) & "," & ipGatewayArray(3)
+                    NetworkConf.GatewayAddress.Text = ipGatewayArray(0) & AddressSeparator & ipGatewayArray(1) & AddressSeparator & ipGatewayArray(2) & AddressSeparator & ipGatewayArray(3)
                 Else
                     NetworkConf.GatewayAddress.Text = currDevice.gatewayStr
                 End If
@@ -1504,9 +1508,9 @@ Public Class RalvaNor
         End If
         If ScanConf.ShowDialog() = DialogResult.OK Then
             If ScanConf.ScanAddress.Text IsNot Nothing Then
-                If ScanConf.ScanAddress.Text.Contains(",") Then
-                    Dim ipArray() As String = ScanConf.ScanAddress.Text.Split(New Char() {","c})
-                    Dim ipScanArray() As String = ScanConf.ScanAddress.Text.Split(New Char() {","c})
+                If ScanConf.ScanAddress.Text.Contains(AddressSeparator) Then
+                    Dim ipArray() As String = ScanConf.ScanAddress.Text.Split(AddressSeparator)
+                    Dim ipScanArray() As String = ScanConf.ScanAddress.Text.Split(AddressSeparator)
                     Dim k As Integer = 0
                     For k = 0 To 3
                         ipArray(k) = Trim(ipArray(k))
@@ -1526,7 +1530,7 @@ Public Class RalvaNor
                         For i = 0 To 253
                             ' "1" + i is numeric addition, so the last octet runs from 1 at i = 0
                             ' to 254 at i = 253.
-                            ScanStatus.ScanningAddress.Text = ipScanArray(0) & "," & ipScanArray(1) & "," & ipScanArray(2) & "," & "1" + i
+                            ScanStatus.ScanningAddress.Text = ipScanArray(0) & AddressSeparator & ipScanArray(1) & AddressSeparator & ipScanArray(2) & AddressSeparator & "1" + i
                             ScanStatus.Refresh()
                             SNMP_POLL.PingV4(ipArray(0) & "." & ipArray(1) & "." & ipArray(2) & "." & "1" + i)
                             Sleep(250)

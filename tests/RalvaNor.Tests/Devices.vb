@@ -37,6 +37,24 @@ Public Class DeviceRun
             Function(n) n.Nodes.Cast(Of TreeNode)().Any(Function(c) c.Text.StartsWith(start))), seconds)
     End Function
 
+    ''' <summary>
+    ''' Right-clicks the IP node keyed ip and picks its context-menu item tagged tag, as a user does;
+    ''' the handler goes on without being waited for, since it may open a dialog.
+    ''' </summary>
+    Public Sub Menu(ByVal ip As String, ByVal tag As String)
+        Ui.Post(Sub()
+                    Dim node As TreeNode = Form.TreeView1.Nodes.Find(ip, True).First()
+                    Ui.Raise(Form.TreeView1, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(node, MouseButtons.Right, 1, 0, 0))
+                    Dim item = node.ContextMenuStrip.Items.Cast(Of ToolStripItem)().First(Function(i) i.Tag = tag)
+                    Ui.Raise(node.ContextMenuStrip, "OnItemClicked", New ToolStripItemClickedEventArgs(item))
+                End Sub)
+    End Sub
+
+    ''' <summary>Whether the stand-in has received a request whose decoded line contains text.</summary>
+    Public Function Got(ByVal text As String) As Boolean
+        Return StandIn.Requests().Any(Function(r) r.Contains(text))
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui.Run(Sub() Global.RalvaNor.My.MyProject.Forms.RalvaNor = Nothing)
         StandIn.Stop()

@@ -11,6 +11,7 @@ Public Module Ui
             If marshal IsNot Nothing Then Return
             Dim t As New Threading.Thread(
                 Sub()
+                    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
                     marshal = New Control()
                     marshal.CreateControl()
                     Dim handle = marshal.Handle
@@ -52,6 +53,32 @@ Public Module Ui
         Loop While Now < until
         Return False
     End Function
+
+    ''' <summary>Waits for a shown form of type T that matches, such as a dialog that a handler opened.</summary>
+    Public Function WaitForForm(Of T As Form)(Optional ByVal match As Func(Of T, Boolean) = Nothing, Optional ByVal seconds As Double = 10) As T
+        Dim found As T = Nothing
+        Assert.True(WaitFor(Function()
+                                found = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso (match Is Nothing OrElse match(f)))
+                                Return found IsNot Nothing
+                            End Function, seconds), GetType(T).Name & " was not shown")
+        Return found
+    End Function
+
+    ''' <summary>Waits for the message box that the program shows, closes it and returns its texts.</summary>
+    Public Function CloseMessage() As String
+        Dim box As Form = WaitForForm(Of Form)(Function(f) f.GetType().Name = "MessageBoxForm")
+        Return Run(Function()
+                       Dim texts = box.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                           Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(box)))
+                       box.Close()
+                       Return String.Join(" | ", texts)
+                   End Function)
+    End Function
+
+    ''' <summary>Calls a control's protected On... method, as the control does when the user acts.</summary>
+    Public Sub Raise(ByVal target As Object, ByVal method As String, ByVal e As EventArgs)
+        target.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(target, New Object() {e})
+    End Sub
 
     ''' <summary>The main form as My.Application's OnCreateMainForm makes it, shown.</summary>
     Public Function MainForm() As Global.RalvaNor.RalvaNor
