@@ -84,7 +84,7 @@ Namespace AKForms
         Public Event onGetEntry(ByVal Key As String, ByRef m As AKSNMP.sModel)
         Public Event onDeleteEntry(ByVal Key As String)
 
-        Public WithEvents UpdateButton As New Button
+        Private WithEvents UpdateButton As New Button
         Private WithEvents SNMP As New AKSNMP
         Private device As AKSNMP.sModel
 

@@ -13,8 +13,7 @@ Public Module Ui
                 Sub()
                     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
                     marshal = New Control()
-                    marshal.CreateControl()
-                    Dim handle = marshal.Handle
+                    Dim handle = marshal.Handle ' Invoke needs the handle made on this thread
                     started.Set()
                     Application.Run()
                 End Sub)

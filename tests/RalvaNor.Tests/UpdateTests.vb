@@ -14,7 +14,7 @@ Public Class UpdateTests
             Dim window = Ui.WaitForForm(Of XTUpdate)(Function(f) f.Controls.OfType(Of Label)().First().Text.StartsWith("127.0.1.2"))
             Try
                 Assert.Equal(0, Ui.Run(Function()
-                                           window.UpdateButton.PerformClick()
+                                           window.Controls.OfType(Of Button)().Single().PerformClick()
                                            Return run.Form.TreeView1.Nodes.Find("127.0.1.2", True).Length
                                        End Function))
                 Assert.True(run.WaitForNode("127.0.1.2 (02-00-5E-10-01-02)"))
