@@ -5,7 +5,7 @@ Public Class ListTests
         Using run As New DeviceRun(DeviceRun.EfLine, DeviceRun.DigiLine)
             Assert.True(run.WaitForNode("127.0.1.2 ("))
             Assert.True(run.WaitForNode("127.0.1.3 ("))
-            Dim learned As Integer = Ui.Run(Function() CType(run.Form.GetType().GetField("ScanTable", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(run.Form), Hashtable).Count)
+            Dim learned As Integer = Ui.Run(Function() CType(Ui.Field(run.Form, "ScanTable"), Hashtable).Count)
             Dim watch = Stopwatch.StartNew()
             Dim nodes As Integer = Ui.Run(Function()
                                               run.Form.BUTTON_REFRESH.PerformClick()

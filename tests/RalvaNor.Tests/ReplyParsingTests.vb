@@ -13,27 +13,23 @@ Public Class ReplyParsingTests
         Return New Byte() {68, 73, 71, 73, 0, type, 0, CByte(body.Length)}.Concat(body).ToArray()
     End Function
 
-    Private Shared Function Field(ByVal o As Object, ByVal name As String) As Object
-        Return o.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(o)
-    End Function
-
     ''' <summary>processedUpdPackets, as receiveUpdPackets hands it each datagram of the 2362 exchange.</summary>
     Private Shared Function Parse(ByVal packet() As Byte) As Hashtable
         Dim form As New Global.RalvaNor.RalvaNor
         form.GetType().GetMethod("processedUpdPackets", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, New Object() {packet})
-        Return Field(form, "DeviceTable")
+        Return Ui.Field(form, "DeviceTable")
     End Function
 
     <Fact>
     Public Sub ReplyFillsDeviceTableWhileCutShortOrOtherTypesAreDropped()
         Dim table As Hashtable = Parse(Reply(2))
         Dim device = table("127.0.1.9")
-        Assert.Equal("dev9", Field(device, "hostName"))
-        Assert.Equal("255.255.255.0", Field(device, "maskStr"))
-        Assert.Equal("127.0.1.1", Field(device, "gatewayStr"))
-        Assert.Equal(CByte(1), Field(device, "dhcp"))
-        Assert.Equal(CByte(0), Field(device, "oamConfEnable"))
-        Assert.Equal("02-00-5E-10-01-09", BitConverter.ToString(Field(device, "macAddress"), 0, 6))
+        Assert.Equal("dev9", Ui.Field(device, "hostName"))
+        Assert.Equal("255.255.255.0", Ui.Field(device, "maskStr"))
+        Assert.Equal("127.0.1.1", Ui.Field(device, "gatewayStr"))
+        Assert.Equal(CByte(1), Ui.Field(device, "dhcp"))
+        Assert.Equal(CByte(0), Ui.Field(device, "oamConfEnable"))
+        Assert.Equal("02-00-5E-10-01-09", BitConverter.ToString(Ui.Field(device, "macAddress"), 0, 6))
 
         Dim full As Byte() = Reply(2)
         Assert.Empty(Parse(full.Take(full.Length - 5).ToArray()))

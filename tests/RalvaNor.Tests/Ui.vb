@@ -79,6 +79,11 @@ Public Module Ui
         target.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(target, New Object() {e})
     End Sub
 
+    ''' <summary>Reads a field of the program's own, private ones included.</summary>
+    Public Function Field(ByVal o As Object, ByVal name As String) As Object
+        Return o.GetType().GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(o)
+    End Function
+
     ''' <summary>The main form as My.Application's OnCreateMainForm makes it, shown.</summary>
     Public Function MainForm() As Global.RalvaNor.RalvaNor
         Return Run(Function()
