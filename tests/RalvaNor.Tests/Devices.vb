@@ -50,6 +50,14 @@ Public Class DeviceRun
                 End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Waits until the stand-in, past its first count requests, is asked for the settings of the
+    ''' device with this MAC: the program has cleared its tables and found the device again.
+    ''' </summary>
+    Public Function WaitForQuery(ByVal count As Integer, ByVal mac As String) As Boolean
+        Return Ui.WaitFor(Function() StandIn.Requests().Skip(count).Any(Function(r) r.Contains("type 1 query MAC " & mac)))
+    End Function
+
     ''' <summary>Whether the stand-in has received a request whose decoded line contains text.</summary>
     Public Function Got(ByVal text As String) As Boolean
         Return StandIn.Requests().Any(Function(r) r.Contains(text))

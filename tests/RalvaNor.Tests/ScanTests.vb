@@ -44,7 +44,8 @@ Public Class ScanTests
             Dim shown As New List(Of String)
             Dim until As Date = Now.AddSeconds(5)
             Do While Now < until
-                Dim text As String = status.ScanningAddress.Text.Replace(" ", "")
+                ' Read while it changes, the box may show prompt characters for a moment.
+                Dim text As String = status.ScanningAddress.Text.Replace(" ", "").Replace("_", "")
                 If text.Any(AddressOf Char.IsDigit) AndAlso Not shown.Contains(text) Then shown.Add(text)
                 Threading.Thread.Sleep(20)
             Loop

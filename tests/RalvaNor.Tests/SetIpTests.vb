@@ -20,9 +20,11 @@ Public Class SetIpTests
                        conf.IPAddress.Text = "127.000.001.012"
                        conf.SetNetwOk.PerformClick()
                    End Sub)
+            Dim sent As Integer = run.StandIn.Requests().Length
             Assert.Contains("The router is rebooting for 10sec.", Ui.CloseMessage())
             Assert.True(run.Got("127.0.1.255:2362 <- 127.0.0.1:2362 type 3 static 127.0.1.12 mask 255.255.255.0 gateway 127.0.1.1 MAC 02-00-5E-10-01-02"))
             Assert.True(run.Got("type 5 reboot MAC 02-00-5E-10-01-02"))
+            Assert.True(run.WaitForQuery(sent, "02-00-5E-10-01-02"))
             Assert.True(run.WaitForNode("127.0.1.12 (02-00-5E-10-01-02)"))
 
             run.Menu("127.0.1.12", "SV_SETIP")
@@ -31,8 +33,10 @@ Public Class SetIpTests
                        conf.dhcp.Checked = True
                        conf.SetNetwOk.PerformClick()
                    End Sub)
+            sent = run.StandIn.Requests().Length
             Assert.Contains("The router is rebooting for 10sec.", Ui.CloseMessage())
             Assert.True(run.Got("type 7 dhcp MAC 02-00-5E-10-01-02"))
+            Assert.True(run.WaitForQuery(sent, "02-00-5E-10-01-02"))
             Assert.True(run.WaitForNode("127.0.1.12 (02-00-5E-10-01-02)"))
             run.Menu("127.0.1.12", "SV_SETIP")
             conf = Ui.WaitForForm(Of NetworkConf)()
