@@ -8,6 +8,10 @@ Public Class SetIpTests
     Public Sub StaticThenDhcpConfigurationReachTheDeviceWhichComesBackWithIt()
         Using run As New DeviceRun(DeviceRun.EfLine)
             Assert.True(run.WaitForNode("127.0.1.2 ("))
+            ' Poll off: the reply to a timer poll, handled on the receiving thread while the program
+            ' clears its tables after the reboot message, could leave the device listed in the
+            ' table but never queried nor shown again. The reset's own poll does not need it.
+            Ui.Run(Sub() run.Form.BUTTON_POLL.PerformClick())
             run.Menu("127.0.1.2", "SV_SETIP")
             Dim conf = Ui.WaitForForm(Of NetworkConf)()
             Ui.Run(Sub()
