@@ -547,7 +547,8 @@ Public Class RalvaNor
             TN.Nodes(0).Tag = "MODEL"
             If DeviceTable.ContainsKey(orgIP) = True Then
                 Dim Device As deviceData = DeviceTable.Item(orgIP)
-                macStr = " (" & System.BitConverter.ToString(Device.macAddress, 0, 6) & ")"
+                ' A reply without a MAC element keeps the MAC text from the SNMP reply.
+                If Device.macAddress IsNot Nothing Then macStr = " (" & System.BitConverter.ToString(Device.macAddress, 0, 6) & ")"
                 Dim entryLine As String = String.Format("{0,-38:N0} {1,-40}", orgIP & macStr, Device.hostName)
 
                 ' DeleteEntry, AddTreeNode and NodeMouseClick all look the IP node up by its key

@@ -18,6 +18,7 @@ Public Class Device
     Public Dhcp As Byte
     Public Oam As Byte
     Public OnSharedAddress As Boolean
+    Public MacInReply As Boolean
     Friend Snmp As Socket
     Friend Udp As Socket
     Friend Pending As Byte()
@@ -27,7 +28,8 @@ Public Class Device
         Dim f() As String = line.Split("|"c)
         Return New Device With {.Address = f(0), .Description = f(1), .Name = f(2), .Release = f(3),
             .Mac = f(4).Split("-"c).Select(Function(h) Convert.ToByte(h, 16)).ToArray(), .HostName = f(5),
-            .Mask = f(6), .Gateway = f(7), .Dhcp = CByte(f(8)), .Oam = CByte(f(9)), .OnSharedAddress = f(10) = "1"}
+            .Mask = f(6), .Gateway = f(7), .Dhcp = CByte(f(8)), .Oam = CByte(f(9)), .OnSharedAddress = f(10) = "1",
+            .MacInReply = f.Length < 12 OrElse f(11) = "1"}
     End Function
 End Class
 
@@ -198,7 +200,7 @@ Public Class StandIn
                       body.Add(CByte(value.Length))
                       body.AddRange(value)
                   End Sub
-        add(1, d.Mac)
+        If d.MacInReply Then add(1, d.Mac)
         add(2, IPAddress.Parse(d.Address).GetAddressBytes())
         add(3, IPAddress.Parse(d.Mask).GetAddressBytes())
         add(11, IPAddress.Parse(d.Gateway).GetAddressBytes())
