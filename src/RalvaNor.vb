@@ -833,8 +833,8 @@ Public Class RalvaNor
                             Return
                         End If
                     End If
-                    ' Only one update window is created; later Update clicks reuse it. In this
-                    ' file the flag is cleared only by the Catch below.
+                    ' Only one update window is open at a time; later Update clicks reuse it. The
+                    ' flag is cleared when the window closes and by the Catch below.
                     If bUpdateWinExist = False Then
                         bUpdateWinExist = True
                         XTUpdate = New XTUpdate
@@ -967,6 +967,9 @@ Public Class RalvaNor
             End If
         Next
 
+    End Sub
+    Private Sub XTUpdate_onFromClosed() Handles XTUpdate.onFromClosed
+        bUpdateWinExist = False
     End Sub
     Public Sub MID_Closed() Handles XTBrowser.onFromClosed, XTConnect.onFromClosed, XTSerial.onFromClosed, XTTelnet.onFromClosed, XTUpdate.onFromClosed, XTScanIPv4.onFromClosed, XTSetIPv4.onFromClosed
         If Me.MdiChildren.Count <= 2 Then

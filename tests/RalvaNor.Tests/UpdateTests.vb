@@ -21,6 +21,10 @@ Public Class UpdateTests
             Finally
                 Ui.Run(Sub() window.Close())
             End Try
+            ' Once closed, the window opens again on the next Update.
+            run.Menu("127.0.1.2", "UPDATE")
+            window = Ui.WaitForForm(Of XTUpdate)()
+            Ui.Run(Sub() window.Close())
         End Using
     End Sub
 
