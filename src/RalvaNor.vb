@@ -1222,7 +1222,6 @@ Public Class RalvaNor
 
 
     Private Function SendConfUpdPackets(ByVal ipAddr As String, ByVal currDevice As deviceData) As Boolean
-        Dim udpClient As New UdpClient(2362)
         Dim destAddress As IPAddress = IPAddress.Parse(ipAddr)
         Dim sendupdPackets(100) As Byte
         Dim restupdPackets As Boolean
@@ -1251,7 +1250,7 @@ Public Class RalvaNor
             ' stripped, so "010" becomes "10" and "000" becomes "0". Address, mask and gateway go to
             ' bytes 8-11, 12-15 and 16-19; a field without a separator leaves its four bytes at 0. This parsing
             ' runs outside the Try, so fewer than four parts or a non-numeric part throws to the
-            ' caller before anything is sent.
+            ' caller before port 2362 is bound and anything is sent.
             If NetworkConf.IPAddress.Text.Contains(AddressSeparator) Then
                 Dim ipArray() As String = NetworkConf.IPAddress.Text.Split(AddressSeparator)
                 Dim k As Integer = 0
@@ -1325,6 +1324,7 @@ Public Class RalvaNor
         sendupdPackets(sendIndex) = 115
 
         sendIndex += 1
+        Dim udpClient As New UdpClient(2362)
         Try
             udpClient.Connect(destAddress, 2362)
             udpClient.Send(sendupdPackets, sendIndex)
@@ -1447,7 +1447,8 @@ Public Class RalvaNor
             End If
             If NetworkConf.ShowDialog() = DialogResult.OK Then
                 NetworkConf.IPAddress.Text = Trim(NetworkConf.IPAddress.Text)
-                If NetworkConf.IPAddress.Text Is Nothing Then
+                ' A cleared field still holds its separators; with zeros alone it gives 0.0.0.0.
+                If NetworkConf.IPAddress.Text.Trim(" "c, AddressSeparator, "0"c) = "" Then
                     MsgBox("The IP address 0.0.0.0 is invalid !")
                     Return False
                 End If

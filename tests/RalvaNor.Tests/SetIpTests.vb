@@ -50,6 +50,25 @@ Public Class SetIpTests
     End Sub
 
     <Fact>
+    Public Sub ClearedOrIncompleteAddressSendsNothingAndLeavesThePortFree()
+        Using run As New DeviceRun(DeviceRun.EfLine)
+            Assert.True(run.WaitForNode("127.0.1.2 ("))
+            For Each entry As String() In {New String() {"", "The IP address 0.0.0.0 is invalid !"},
+                                           New String() {"127.000.001.", "Input string was not in a correct format"}}
+                run.Menu("127.0.1.2", "SV_SETIP")
+                Dim conf = Ui.WaitForForm(Of NetworkConf)()
+                Ui.Run(Sub()
+                           conf.IPAddress.Text = entry(0)
+                           conf.SetNetwOk.PerformClick()
+                       End Sub)
+                Assert.Contains(entry(1), Ui.CloseMessage())
+                Assert.DoesNotContain(New Net.IPEndPoint(Net.IPAddress.Any, 2362), Net.NetworkInformation.IPGlobalProperties.GetIPGlobalProperties().GetActiveUdpListeners())
+            Next
+            Assert.False(run.Got("type 3") OrElse run.Got("type 5"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OamFlagRefusesTheDialogAndCancelSendsNothing()
         Using run As New DeviceRun(DeviceRun.EfLine, OamLine)
             Assert.True(run.WaitForNode("127.0.1.2 ("))
