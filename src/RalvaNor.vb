@@ -1539,6 +1539,8 @@ Public Class RalvaNor
                             ScanStatus.Refresh()
                             SNMP_POLL.PingV4(ipArray(0) & "." & ipArray(1) & "." & ipArray(2) & "." & "1" + i)
                             Sleep(250)
+                            ' Handles the clicks meanwhile, so the status window can stop the sweep.
+                            Application.DoEvents()
                             If ScanStatus.StopScan.Checked = False Then
                                 Exit For
                             End If
