@@ -1159,7 +1159,7 @@ Public Class RalvaNor
             If recvStr = "DIGI" Then
                 If recv(4) = 0 And recv(5) = 2 Then ' reply Type 2
                     ' unpack length of the TLVs
-                    recvlen = (recv(6) << 0) + recv(7)
+                    recvlen = (CShort(recv(6)) << 8) + recv(7)
                     index = 8 ' this is where the TLVs start
 
                     ' Each element is a type byte, a length byte and that many value bytes.
