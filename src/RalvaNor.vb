@@ -49,7 +49,8 @@ Public Class RalvaNor
     Private DeviceTable As New Hashtable
     ''' <summary>
     ''' ScanTable is only ever added to, never cleared, so learned addresses stay polled across
-    ''' Refresh. Values are always 1; only the keys are used.
+    ''' Refresh. Values are always 1; only the keys are used. Replies add to it on the receiving
+    ''' thread, so the polls walk a copy.
     ''' </summary>
     Private ScanTable As New Hashtable
     Private bUpdateWinExist As Boolean = False
@@ -114,7 +115,7 @@ Public Class RalvaNor
         For iloop = 0 To 2
             If SNMP_POLL.SupportIPv4 And BUTTON_IPV4.Checked Then
                 SNMP_POLL.PingV4(My.Settings.PollBroadcastAddress)
-                For Each e2 In ScanTable
+                For Each e2 In ScanTable.Clone()
                     SNMP_POLL.PingV4(e2.Key)
                 Next
             End If
@@ -274,7 +275,7 @@ Public Class RalvaNor
             If SNMP_POLL.SupportIPv4 And BUTTON_IPV4.Checked Then
                 SNMP_POLL.PingV4(My.Settings.PollBroadcastAddress)
                 Dim e2 As DictionaryEntry
-                For Each e2 In ScanTable
+                For Each e2 In ScanTable.Clone()
                     ' Each 250 ms pause blocks the UI thread; with 8 ScanTable entries it is held
                     ' for 2 s.
                     Sleep(250)
@@ -722,7 +723,7 @@ Public Class RalvaNor
             If SNMP_POLL.SupportIPv4 And BUTTON_IPV4.Checked Then
                 SNMP_POLL.PingV4(My.Settings.PollBroadcastAddress)
                 Dim e2 As DictionaryEntry
-                For Each e2 In ScanTable
+                For Each e2 In ScanTable.Clone()
                     SNMP_POLL.PingV4(e2.Key)
                 Next
             End If
@@ -1471,7 +1472,7 @@ Public Class RalvaNor
                 If SNMP_POLL.SupportIPv4 And BUTTON_IPV4.Checked Then
                     SNMP_POLL.PingV4(My.Settings.PollBroadcastAddress)
                     Dim e2 As DictionaryEntry
-                    For Each e2 In ScanTable
+                    For Each e2 In ScanTable.Clone()
                         SNMP_POLL.PingV4(e2.Key)
                     Next
                 End If
