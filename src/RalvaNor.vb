@@ -487,7 +487,6 @@ Public Class RalvaNor
     Private Sub SNMP_CREATE_VIEW_ENTRY(ByVal m As sModel, ByVal keyIP As String, ByVal orgIP As String)
         Try
             Dim TN As New TreeNode
-            Dim TNC As New TreeNode
             Dim mcaddr(6) As Byte
             Dim macStr As String
             Dim deviceVer As String
@@ -1045,7 +1044,6 @@ Public Class RalvaNor
             Dim mcaddr As Int32 = System.BitConverter.ToInt32(ipBytes, 0)
 
             Dim pMacAddr(5) As Byte
-            Dim Dev_Address As System.Text.Encoding = System.Text.Encoding.Default
 
             ' PhyAddrLen passes in the buffer size of 6. SendARP returns 0 on success and writes
             ' the MAC into pMacAddr.
@@ -1083,8 +1081,6 @@ Public Class RalvaNor
         Dim udpClient As New UdpClient(2362)
         Dim destAddress As IPAddress = IPAddress.Parse(ipAddr)
         Dim sendupdPackets(100) As Byte
-        Dim restupdPackets As Boolean
-        Dim RemoteIpEndPoint As New IPEndPoint(IPAddress.Any, 0)
         Dim receivethread As New Threading.Thread(AddressOf receiveUpdPackets)
         ' DIGI:0000:0001:0006:MAC:
         sendupdPackets(0) = 68
@@ -1117,8 +1113,7 @@ Public Class RalvaNor
             ' Any datagram arriving on port 2362 within 300 ms counts as success. On timeout the
             ' thread blocked in Receive is aborted and its socket closed.
             If ThreadIsFinished.WaitOne(300, False) Then     ' wait to be flagged by the thread before continuing
-                restupdPackets = True
-                Return restupdPackets
+                Return True
             Else
                 receivethread.Abort()
                 receivingUdpClient.Close()
@@ -1225,7 +1220,6 @@ Public Class RalvaNor
     Private Function SendConfUpdPackets(ByVal ipAddr As String, ByVal currDevice As deviceData) As Boolean
         Dim destAddress As IPAddress = IPAddress.Parse(ipAddr)
         Dim sendupdPackets(100) As Byte
-        Dim restupdPackets As Boolean
         ' DIGI:0000:0001:0006:MAC:
         Dim sendIndex As Byte
         Dim receivethread As New Threading.Thread(AddressOf receiveUpdPackets)
@@ -1358,8 +1352,7 @@ Public Class RalvaNor
                 udpClient2.Send(sendupdPackets, 19)
                 udpClient2.Close()
 
-                restupdPackets = True
-                Return restupdPackets
+                Return True
             Else
                 receivethread.Abort()
                 receivingUdpClient.Close()
@@ -1499,7 +1492,6 @@ Public Class RalvaNor
 #Region "IP-SCAN"
     Private Function ScanIp() As Object
         Dim i As Integer
-        Dim macAddress(6) As Byte
         ScanConf.StartPosition = FormStartPosition.CenterScreen
         ScanConf.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedToolWindow
         ScanConf.MaximizeBox = False
