@@ -1041,15 +1041,15 @@ Public Class RalvaNor
 
             Dim address As IPAddress = IPAddress.Parse(ipAddr)
             Dim ipBytes() As Byte = address.GetAddressBytes()
-            Dim mcaddr As Int32 = System.BitConverter.ToInt32(ipBytes, 0)
+            Dim destIP As Int32 = System.BitConverter.ToInt32(ipBytes, 0)
 
             Dim pMacAddr(5) As Byte
 
-            ' PhyAddrLen passes in the buffer size of 6. SendARP returns 0 on success and writes
-            ' the MAC into pMacAddr.
-            Dim reval As Long = SendARP(mcaddr, 0, pMacAddr, pMacAddr.Length)
+            ' PhyAddrLen passes in the buffer size of 6. SendARP returns NO_ERROR on success and
+            ' writes the MAC into pMacAddr.
+            Dim reval As Long = SendARP(destIP, 0, pMacAddr, pMacAddr.Length)
 
-            If (reval = 0) Then
+            If (reval = NO_ERROR) Then
                 t = System.BitConverter.ToString(pMacAddr, 0, pMacAddr.Length)
                 If SendRecvUpdPackets(pMacAddr, My.Settings.DeviceQueryGroup) = False Then
                     SendRecvUpdPackets(pMacAddr, ipAddr)
