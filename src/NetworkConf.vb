@@ -5,75 +5,75 @@
 Public Class NetworkConf
 
     ''' <summary>
-    ''' Lets through only digits and backspace (Chr(8)). InStr returns 0 for any other key, and
+    ''' Lets through only digits and backspace. InStr returns 0 for any other key, and
     ''' setting Handled drops it. The handlers below repeat this rule.
     ''' </summary>
     Private Sub IP0_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If InStr("0123456789" & Chr(8), e.KeyChar) = 0 Then
+        If InStr("0123456789" & ControlChars.Back, e.KeyChar) = 0 Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub IP1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If InStr("0123456789" & Chr(8), e.KeyChar) = 0 Then
+        If InStr("0123456789" & ControlChars.Back, e.KeyChar) = 0 Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub IP2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If InStr("0123456789" & Chr(8), e.KeyChar) = 0 Then
+        If InStr("0123456789" & ControlChars.Back, e.KeyChar) = 0 Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub IP4_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If InStr("0123456789" & Chr(8), e.KeyChar) = 0 Then
+        If InStr("0123456789" & ControlChars.Back, e.KeyChar) = 0 Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub SubNet0_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If InStr("0123456789" & Chr(8), e.KeyChar) = 0 Then
+        If InStr("0123456789" & ControlChars.Back, e.KeyChar) = 0 Then
             e.Handled = True
         End If
     End Sub
     Private Sub SubNet1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If InStr("0123456789" & Chr(8), e.KeyChar) = 0 Then
+        If InStr("0123456789" & ControlChars.Back, e.KeyChar) = 0 Then
             e.Handled = True
         End If
     End Sub
     Private Sub SubNet2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If InStr("0123456789" & Chr(8), e.KeyChar) = 0 Then
+        If InStr("0123456789" & ControlChars.Back, e.KeyChar) = 0 Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub SubNet3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If InStr("0123456789" & Chr(8), e.KeyChar) = 0 Then
+        If InStr("0123456789" & ControlChars.Back, e.KeyChar) = 0 Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub Gate0_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If InStr("0123456789" & Chr(8), e.KeyChar) = 0 Then
+        If InStr("0123456789" & ControlChars.Back, e.KeyChar) = 0 Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub Gate1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If InStr("0123456789" & Chr(8), e.KeyChar) = 0 Then
+        If InStr("0123456789" & ControlChars.Back, e.KeyChar) = 0 Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub Gate2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If InStr("0123456789" & Chr(8), e.KeyChar) = 0 Then
+        If InStr("0123456789" & ControlChars.Back, e.KeyChar) = 0 Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub Gate3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If InStr("0123456789" & Chr(8), e.KeyChar) = 0 Then
+        If InStr("0123456789" & ControlChars.Back, e.KeyChar) = 0 Then
             e.Handled = True
         End If
     End Sub
