@@ -263,7 +263,7 @@ Public Class RalvaNor
 
 
     End Sub
-    Private Sub BUTTON_REFRESH_Click_1(sender As Object, e As EventArgs) Handles BUTTON_REFRESH.Click
+    Private Sub BUTTON_REFRESH_Click(sender As Object, e As EventArgs) Handles BUTTON_REFRESH.Click
         InitTreeView()
         ProductTable.Clear()
         DeviceTable.Clear()
